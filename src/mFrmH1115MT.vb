@@ -64,6 +64,8 @@ Public Class mFrmH1115MT
 
     Private Sub FrmH1296MT_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         Dim cnt As Integer
+        ' Mono raises Shown even after Load has closed the form (unreadable definition file).
+        If gFrmプリント範囲 Is Nothing Then Exit Sub
         ' Handlers are wired before ShowDialog, so events the range form raises while opening
         ' already reach this form.
         With gFrmプリント範囲

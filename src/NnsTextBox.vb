@@ -1,0 +1,8 @@
+Namespace NnsTextBox
+    '***************************************
+    '   入力テキストボックス
+    '***************************************
+    Public Class NnsTextBox
+        Inherits System.Windows.Forms.TextBox
+    End Class
+End Namespace
