@@ -134,8 +134,13 @@ Public Module Drive
         Next
     End Sub
 
+    ' Each row as its values joined by commas.
+    Public Function Rows(ByVal text As String, ParamArray values() As Object) As String()
+        Return Sql(text, values).Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray)).ToArray()
+    End Function
+
     Public Function Points() As String
-        Return String.Join(",", Sql("SELECT CCD, POINT FROM KMF ORDER BY KAISYA, CCD").Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & r(1)))
+        Return String.Join(" ", Rows("SELECT CCD, POINT FROM KMF ORDER BY KAISYA, CCD"))
     End Function
 
     ' Runs the exe with its batch argument in a copy of the program folder whose settings take the
@@ -170,6 +175,7 @@ Public MustInherit Class ProgramTest
 
     Protected Sub New()
         IO.File.Delete(DefinitionFile)
+        IO.File.Delete(IO.Path.Combine(AppDir, "H1115MT.log"))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
