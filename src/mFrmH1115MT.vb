@@ -76,6 +76,9 @@ Public Class mFrmH1115MT
             AddHandler .Frmプリント範囲_Lost, AddressOf gFrmプリント範囲_Lost
             AddHandler .Frmプリント範囲_Got, AddressOf gFrmプリント範囲_Got
             AddHandler .Frmプリント範囲_Txtchg, AddressOf gFrmプリント範囲_TxtChg      '[Add] 2017/04/17
+            AddHandler .Frmプリント範囲_Chk1Chg, AddressOf gFrmプリント範囲_Chk1Chg
+            AddHandler .Frmプリント範囲_Chk2Chg, AddressOf gFrmプリント範囲_Chk2Chg
+            AddHandler .Frmプリント範囲_Chk3Chg, AddressOf gFrmプリント範囲_Chk3Chg
 
             .mstr画面定義_File = mstr画面定義_File
             ' After the assignment both forms refer to the same arrays. The definitions loaded at
