@@ -17,7 +17,7 @@ as_pg "'$bin/pg_ctl' -D '$data' status" >/dev/null 2>&1 ||
 sql() { psql -q -v ON_ERROR_STOP=1 -h localhost -p "$port" -U postgres "$@"; }
 if [ -z "$(sql -d postgres -tAc "SELECT 1 FROM pg_database WHERE datname = 'h1115mt'")" ]; then
   sql -d postgres -c "CREATE DATABASE h1115mt"
+  sql -d h1115mt -f "$here/../src/SQL/H1115MT.sql" -f "$here/oracle-compat.sql"
   sql -d h1115mt -c "ALTER DATABASE h1115mt SET search_path = compat, pg_catalog, public"
-  sql -d h1115mt -f "$here/oracle-compat.sql" -f "$here/../src/SQL/H1115MT.sql"
 fi
 echo "PostgreSQL for H1115MT on localhost:$port, database h1115mt"

@@ -30,12 +30,14 @@ Public Class 起動Tests
         EditXml(DefinitionFile, Sub(root)
                                     root.Element("Xml店舗").Value = root.Element("Xml店舗").Value.Replace("店舗コード*:      ,0001,000,0220,0250", "店番*:,0001,000,0300,0120")
                                     root.Element("Xml部門").Value = root.Element("Xml部門").Value.Replace(",0001,000,", ",0000,000,")
+                                    root.Element("Xmlプリンター").Value = "LBP-1"
                                 End Sub)
         Start(Sub()
                   Dim f = Range()
                   Assert.Equal("店番*:", OnUI(f, Function() f.lbl店舗.Text))
                   Assert.Equal(New Point(300, 120), OnUI(f, Function() f.txt店舗From.Location))
                   Assert.False(OnUI(f, Function() f.txt部門From.Visible))
+                  Assert.Equal("LBP-1", Header(f, 11))
                   Press(f, 1)
               End Sub)
     End Sub
