@@ -9,7 +9,7 @@ Public Module Drive
     Public ReadOnly Shift_JIS As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
     Public ReadOnly SettingsFile As String = IO.Path.Combine(AppDir, "INI", "H1115MT_初期設定.xml")
     Public ReadOnly DefinitionFile As String = IO.Path.Combine(AppDir, "INI", "H1115MT_顧客ポイント失効処理.xml")
-    Public ReadOnly Today As Integer = CInt(Now.ToString("yyyyMMdd"))
+    Public ReadOnly Today As Integer = Day(Now)
 
     Public Function Day(ByVal dtm As Date) As Integer
         Return CInt(dtm.ToString("yyyyMMdd"))
