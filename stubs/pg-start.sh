@@ -12,8 +12,11 @@ if [ ! -f "$data/PG_VERSION" ]; then
   mkdir -p "$data" && chown postgres "$data" && chmod 700 "$data"
   as_pg "'$bin/initdb' -D '$data' -A trust -U postgres -E UTF8 --locale=C.UTF-8" >/dev/null
 fi
-as_pg "'$bin/pg_ctl' -D '$data' status" >/dev/null 2>&1 ||
+# A server that doesn't answer is not running: its lock files may be left from a machine that stopped.
+if ! "$bin/pg_isready" -q -h localhost -p "$port"; then
+  rm -f "$data/postmaster.pid" "/tmp/.s.PGSQL.$port" "/tmp/.s.PGSQL.$port.lock"
   as_pg "'$bin/pg_ctl' -D '$data' -w -l '$data/server.log' -o \"-p $port -k /tmp -c listen_addresses=localhost\" start" >/dev/null
+fi
 sql() { psql -q -v ON_ERROR_STOP=1 -h localhost -p "$port" -U postgres "$@"; }
 if [ -z "$(sql -d postgres -tAc "SELECT 1 FROM pg_database WHERE datname = 'h1115mt'")" ]; then
   sql -d postgres -c "CREATE DATABASE h1115mt"
