@@ -152,10 +152,10 @@ Public Module Drive
             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(target))
             IO.File.Copy(file, target)
         Next
-        Dim settings = XDocument.Load(SettingsFile)
-        settings.Root.Element("Xml失効年数").Value = years.ToString()
-        settings.Root.Element("Xml有効期限基準").Value = basis.ToString()
-        settings.Save(IO.Path.Combine(dir, "INI", "H1115MT_初期設定.xml"))
+        EditXml(IO.Path.Combine(dir, "INI", "H1115MT_初期設定.xml"), Sub(root)
+                                                                      root.Element("Xml失効年数").Value = years.ToString()
+                                                                      root.Element("Xml有効期限基準").Value = basis.ToString()
+                                                                  End Sub)
         Dim info As New ProcessStartInfo("mono", "H1115MT.exe " & arg) With {.WorkingDirectory = dir, .UseShellExecute = False}
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         Using p = Process.Start(info)
