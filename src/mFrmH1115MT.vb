@@ -1388,7 +1388,13 @@ Public Class mFrmH1115MT
             gobjCommDB.psbログ出力(gstrPGMID & ",基準日付は ,日付 : " & Format(gint処理日, "0000/00/00"))
 
             'SUB 2014.06.12
-            If fnc既存チェック() = 0 Then
+            Dim int既存件数 As Integer = fnc既存チェック()
+            '戻り値　99999：エラー
+            If int既存件数 = 99999 Then
+                Return False
+            End If
+
+            If int既存件数 = 0 Then
 
                 '2014.05.27 ＳＱＬの整理
                 'SUB 2014.05.27

@@ -86,6 +86,27 @@ Public Class 失効Tests
         Assert.Contains("H1115MT,SQLエラー,   UPDATE KMF", Log(AppDir))
     End Sub
 
+    <Fact>
+    Public Sub F12_FailingExistenceCheck_ShowsTheFailure()
+        Seed({1, 1, 100, Old, Old, Old, 0})
+        Sql("ALTER TABLE KMF_POINT_HIST RENAME COLUMN S_DATE TO S_DATE_X")
+        Try
+            Start(Sub()
+                      Dim f = Range()
+                      Press(f, 12)
+                      Answer("確認", "Yes")
+                      Answer("H1115MT", "OK")
+                      Answer("H1115MT", "OK")
+                      Assert.Equal("顧客ポイント失効処理は完了できませんでした。", Status(f))
+                      Press(f, 1)
+                  End Sub)
+        Finally
+            Sql("ALTER TABLE KMF_POINT_HIST RENAME COLUMN S_DATE_X TO S_DATE")
+        End Try
+        Assert.Equal("1,100", Points())
+        Assert.Contains("H1115MT,SQLエラー, SELECT * FROM KMF_POINT_HIST", Log(AppDir))
+    End Sub
+
     ' Customer 1 is past two years from today only, customer 2 from yesterday too.
     <Theory>
     <InlineData("2", False)>
