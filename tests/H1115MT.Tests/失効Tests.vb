@@ -63,10 +63,16 @@ Public Class 失効Tests
         Assert.Equal(expired, String.Join(" ", Rows("SELECT CCD FROM KMF_POINT_HIST WHERE KBN = 1 AND S_DATE = @p0 ORDER BY CCD", Today)))
     End Sub
 
-    <Fact>
-    Public Sub F12_FailingStep_RollsBackEveryStep()
+    ' A step fails after the history insert (the update) or before anything is written (the
+    ' existence check); the logged lines are separated by "|".
+    <Theory>
+    <InlineData("ALTER TABLE KMF DROP COLUMN KOSTIME", "ALTER TABLE KMF ADD COLUMN KOSTIME NUMERIC(6) DEFAULT 0 NOT NULL",
+                "ポイント失効履歴の登録に成功しました。|H1115MT,SQLエラー,   UPDATE KMF")>
+    <InlineData("ALTER TABLE KMF_POINT_HIST RENAME COLUMN S_DATE TO S_DATE_X", "ALTER TABLE KMF_POINT_HIST RENAME COLUMN S_DATE_X TO S_DATE",
+                "H1115MT,SQLエラー, SELECT * FROM KMF_POINT_HIST")>
+    Public Sub F12_FailingStep_RollsBackEveryStep(ByVal breakSql As String, ByVal restoreSql As String, ByVal logged As String)
         Seed({1, 1, 100, Old, Old, Old, 0})
-        Sql("ALTER TABLE KMF DROP COLUMN KOSTIME")
+        Sql(breakSql)
         Try
             Start(Sub()
                       Dim f = Range()
@@ -78,33 +84,13 @@ Public Class 失効Tests
                       Press(f, 1)
                   End Sub)
         Finally
-            Sql("ALTER TABLE KMF ADD COLUMN KOSTIME NUMERIC(6) DEFAULT 0 NOT NULL")
+            Sql(restoreSql)
         End Try
         Assert.Equal("1,100", Points())
         Assert.Empty(Rows("SELECT * FROM KMF_POINT_HIST"))
-        Assert.Contains("ポイント失効履歴の登録に成功しました。", Log(AppDir))
-        Assert.Contains("H1115MT,SQLエラー,   UPDATE KMF", Log(AppDir))
-    End Sub
-
-    <Fact>
-    Public Sub F12_FailingExistenceCheck_ShowsTheFailure()
-        Seed({1, 1, 100, Old, Old, Old, 0})
-        Sql("ALTER TABLE KMF_POINT_HIST RENAME COLUMN S_DATE TO S_DATE_X")
-        Try
-            Start(Sub()
-                      Dim f = Range()
-                      Press(f, 12)
-                      Answer("確認", "Yes")
-                      Answer("H1115MT", "OK")
-                      Answer("H1115MT", "OK")
-                      Assert.Equal("顧客ポイント失効処理は完了できませんでした。", Status(f))
-                      Press(f, 1)
-                  End Sub)
-        Finally
-            Sql("ALTER TABLE KMF_POINT_HIST RENAME COLUMN S_DATE_X TO S_DATE")
-        End Try
-        Assert.Equal("1,100", Points())
-        Assert.Contains("H1115MT,SQLエラー, SELECT * FROM KMF_POINT_HIST", Log(AppDir))
+        For Each line In logged.Split("|"c)
+            Assert.Contains(line, Log(AppDir))
+        Next
     End Sub
 
     ' Customer 1 is past two years from today only, customer 2 from yesterday too.
