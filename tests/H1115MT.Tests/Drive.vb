@@ -144,7 +144,7 @@ Public Module Drive
     End Function
 
     ' Runs the exe with its batch argument in a copy of the program folder whose settings take the
-    ' expiry years and basis given; returns the folder.
+    ' expiry years and basis given; returns its log and removes the copy.
     Public Function RunBatch(ByVal arg As String, Optional ByVal years As Integer = 2, Optional ByVal basis As Integer = 0) As String
         Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "H1115MT-" & Guid.NewGuid().ToString("N"))
         For Each file In IO.Directory.GetFiles(AppDir, "*", IO.SearchOption.AllDirectories).Where(Function(p) Not p.EndsWith(".log"))
@@ -158,12 +158,16 @@ Public Module Drive
                                                                   End Sub)
         Dim info As New ProcessStartInfo("mono", "H1115MT.exe " & arg) With {.WorkingDirectory = dir, .UseShellExecute = False}
         info.EnvironmentVariables("MONO_IOMAP") = "all"
-        Using p = Process.Start(info)
-            Dim ended = p.WaitForExit(60000)
-            If Not ended Then p.Kill()
-            Assert.True(ended, "the batch did not end")
-        End Using
-        Return dir
+        Try
+            Using p = Process.Start(info)
+                Dim ended = p.WaitForExit(60000)
+                If Not ended Then p.Kill()
+                Assert.True(ended, "the batch did not end")
+            End Using
+            Return Log(dir)
+        Finally
+            IO.Directory.Delete(dir, True)
+        End Try
     End Function
 End Module
 

@@ -100,8 +100,8 @@ Public Class 失効Tests
     Public Sub Batch_ProcessingDateOfMode(ByVal mode As String, ByVal byNoon As Boolean)
         Dim processed = If(byNoon AndAlso Now.Hour >= 12, Today, Day(Now.AddDays(-1)))
         Seed({1, 1, 10, Day(Now.AddYears(-2).AddDays(-1)), 0, 0, 0}, {1, 2, 20, Day(Now.AddYears(-2).AddDays(-2)), 0, 0, 0})
-        Dim dir = RunBatch(mode)
+        Dim logged = RunBatch(mode)
         Assert.Equal(If(processed = Today, "1 2", "2"), String.Join(" ", Rows("SELECT CCD FROM KMF_POINT_HIST WHERE KBN = 1 AND S_DATE = @p0 ORDER BY CCD", processed)))
-        Assert.Contains("H1115MT,夜間バッチモードで顧客失効ポイントを行います。", Log(dir))
+        Assert.Contains("H1115MT,夜間バッチモードで顧客失効ポイントを行います。", logged)
     End Sub
 End Class
