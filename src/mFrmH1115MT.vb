@@ -30,7 +30,7 @@ Public Class mFrmH1115MT
     Private mstrchkNm9 As String        '[Add] 2015/04/30
     Private mblnchkNm9_Chk As Boolean   '[Add] 2015/04/30
 
-    Private Sub mFrmH1296MT_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub mFrmH1115MT_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         ' Operator, level and CSV path are stored in the shared settings before psb共通終了, while
         ' gobjCommDB is still set. An operator of 42 is stored as "00042".
@@ -55,14 +55,14 @@ Public Class mFrmH1115MT
         gFrmプリント範囲 = Nothing
     End Sub
 
-    Private Sub mFrmH1296MT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub mFrmH1115MT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         gstrVER = "Ver " & Me.ProductVersion
 
         ' The definition is read at Load, before Shown hands the item arrays to the range form.
         subXml_画面定義_Read()
     End Sub
 
-    Private Sub FrmH1296MT_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+    Private Sub mFrmH1115MT_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         Dim cnt As Integer
         ' Mono raises Shown even after Load has closed the form (unreadable definition file).
         If gFrmプリント範囲 Is Nothing Then Exit Sub
