@@ -1020,8 +1020,6 @@ Public Class mFrmH1115MT
 
         '2012.03.27 色の記述を整理
 
-        Dim enumIROBLUE As Color = Color.Blue
-
         With gFrmプリント範囲
             Select Case e
 
@@ -1032,7 +1030,7 @@ Public Class mFrmH1115MT
 
                 Case 1
                     If .chk1_1.Checked = True Then
-                        .chk1_1.ForeColor = enumIROBLUE
+                        .chk1_1.ForeColor = Color.Blue
                     Else
                         .chk1_1.ForeColor = Color.Silver
                     End If
@@ -1044,7 +1042,7 @@ Public Class mFrmH1115MT
                     ' 仕入先チェック
                     '-----------------------------------------------------------
                     If .chk1_2.Checked = True Then
-                        .chk1_2.ForeColor = enumIROBLUE
+                        .chk1_2.ForeColor = Color.Blue
                         .chk2_2.Checked = False
                         .chk2_2.Visible = False
                     Else
@@ -1073,7 +1071,7 @@ Public Class mFrmH1115MT
                     ' メーカーチェック
                     '-----------------------------------------------------------
                     If .chk1_3.Checked = True Then
-                        .chk1_3.ForeColor = enumIROBLUE
+                        .chk1_3.ForeColor = Color.Blue
                     Else
                         .chk1_3.ForeColor = Color.Silver
                     End If
@@ -1084,7 +1082,7 @@ Public Class mFrmH1115MT
                     '-----------------------------------------------------------
 
                     If .chk1_4.Checked = True Then
-                        .chk1_4.ForeColor = enumIROBLUE
+                        .chk1_4.ForeColor = Color.Blue
                     Else
                         .chk1_4.ForeColor = Color.Silver
                     End If
@@ -1094,7 +1092,7 @@ Public Class mFrmH1115MT
                     ' カラーチェック
                     '-----------------------------------------------------------
                     If .chk1_5.Checked = True Then
-                        .chk1_5.ForeColor = enumIROBLUE
+                        .chk1_5.ForeColor = Color.Blue
                     Else
                         .chk1_5.ForeColor = Color.Silver
                     End If
@@ -1105,7 +1103,7 @@ Public Class mFrmH1115MT
                     '-----------------------------------------------------------
 
                     If .chk1_6.Checked = True Then
-                        .chk1_6.ForeColor = enumIROBLUE
+                        .chk1_6.ForeColor = Color.Blue
                     Else
                         .chk1_6.ForeColor = Color.Silver
                     End If
@@ -1116,7 +1114,7 @@ Public Class mFrmH1115MT
                     '-----------------------------------------------------------
 
                     If .chk1_7.Checked = True Then
-                        .chk1_7.ForeColor = enumIROBLUE
+                        .chk1_7.ForeColor = Color.Blue
                     Else
                         .chk1_7.ForeColor = Color.Silver
                     End If
@@ -1142,7 +1140,7 @@ Public Class mFrmH1115MT
                         .chk2_4.Visible = False
                         .chk2_7.Visible = False
                         .chk2_8.Visible = False
-                        .chk1_8.ForeColor = enumIROBLUE
+                        .chk1_8.ForeColor = Color.Blue
 
                     Else
 
@@ -1281,8 +1279,6 @@ Public Class mFrmH1115MT
 
     Public Sub gFrmプリント範囲_Chk3Chg(ByVal e As Integer)
 
-        Dim enumIROBLUE As Color = Color.Blue
-
         With gFrmプリント範囲
             Select Case e
                 Case 1
@@ -1290,7 +1286,7 @@ Public Class mFrmH1115MT
                     ' 訂正チェック
                     '-----------------------------------------------------------
                     If .chk3_1.Checked = True Then
-                        .chk3_1.ForeColor = enumIROBLUE
+                        .chk3_1.ForeColor = Color.Blue
                     Else
                         .chk3_1.ForeColor = Color.Silver
                     End If
