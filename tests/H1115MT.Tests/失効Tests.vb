@@ -1,4 +1,4 @@
-' Jobs 3 to 7: F12 実行, a date already processed, the expiry rules, a failing step, the night batch.
+' The expiry: F12 実行, a date already processed, the expiry rules, a failing step, the night batch.
 Public Class 失効Tests
     Inherits ProgramTest
 

@@ -1,4 +1,4 @@
-' Jobs 8 to 11: F3 中止, F1 終了, Shift+F1 担当者 and the check boxes of the range form.
+' The range form's keys: F3 中止, F1 終了, Shift+F1 担当者; and its check boxes.
 Public Class 範囲Tests
     Inherits ProgramTest
 

@@ -1,6 +1,6 @@
 Imports System.Xml.Linq
 
-' Job 1, the start in screen mode; job 2, the screen-definition file.
+' The start in screen mode and the screen-definition file.
 Public Class 起動Tests
     Inherits ProgramTest
 
